@@ -259,16 +259,16 @@ Public Class CProjectile
                 ' The trail is drawn behind the shot, with a length of half the weapon's base
                 ' speed.
                 G.DrawLine(New Pen(myBaseWeapon.Color, myBaseWeapon.Size * 0.1), DrawX(RelativeX), DrawY(RelativeY), _
-                  DrawX(RelativeX) - (myBaseWeapon.Speed * 0.5 * Math.Sin(myAngle)), _
-                  DrawY(RelativeY) + (myBaseWeapon.Speed * 0.5 * Math.Cos(myAngle)))
+                  CSng(DrawX(RelativeX) - (myBaseWeapon.Speed * 0.5 * Math.Sin(myAngle))), _
+                  CSng(DrawY(RelativeY) + (myBaseWeapon.Speed * 0.5 * Math.Cos(myAngle))))
             Case WeaponTypes.Missile, WeaponTypes.Rocket
                 ' The tail end is drawn Size pixels behind the nose, against the direction of
                 ' travel.
                 MX = DrawX(RelativeX) - (myBaseWeapon.Size * Math.Sin(myAngle))
                 MY = DrawY(RelativeY) + (myBaseWeapon.Size * Math.Cos(myAngle))
                 G.FillEllipse(Brushes.BlueViolet, _
-                    MX - myBaseWeapon.Size / 4, MY - myBaseWeapon.Size / 4, _
-                    myBaseWeapon.Size / 2, myBaseWeapon.Size / 2)
+                    CSng(MX - myBaseWeapon.Size / 4), CSng(MY - myBaseWeapon.Size / 4), _
+                    CSng(myBaseWeapon.Size / 2), CSng(myBaseWeapon.Size / 2))
                 G.DrawLine( _
                     New Pen(myBaseWeapon.Color, myBaseWeapon.Size * 0.33), _
                     DrawX(RelativeX), DrawY(RelativeY), MX, MY)
@@ -299,14 +299,14 @@ Public Class CProjectile
                 ' by its own size.
                 For I = 1 To 3
                     Size = Math.Max(myBaseWeapon.Size - (I - 1), 1)
-                    G.FillEllipse(TempBrush, TempX + RelativeX - Size / 2, TempY + RelativeY - Size / 2, Size, Size)
+                    G.FillEllipse(TempBrush, CSng(TempX + RelativeX - Size / 2), CSng(TempY + RelativeY - Size / 2), Size, Size)
                     TempX -= Math.Sin(myAngle) * Size
                     TempY += Math.Cos(myAngle) * Size
                 Next I
             Case WeaponTypes.Pulse
                 ' Subtract 90 to start at the top, subtract 45 to make the arc centered over the angle
                 G.DrawArc(New Pen(myBaseWeapon.Color, myBaseWeapon.Size / 2), _
-                  myX + RelativeX - myBaseWeapon.Size / 2, myY + RelativeY - myBaseWeapon.Size / 2, _
+                  CSng(myX + RelativeX - myBaseWeapon.Size / 2), CSng(myY + RelativeY - myBaseWeapon.Size / 2), _
                   myBaseWeapon.Size, myBaseWeapon.Size, ToDegrees(myAngle) - 90 - 45, 90)
         End Select
 

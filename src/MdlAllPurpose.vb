@@ -55,7 +55,7 @@ Module MdlAllPurpose
     ''' <summary>
     ''' Members are resolved at run time, so both objects must expose left, top, width and height.
     ''' </summary>
-    Function CheckOverlap(ByRef AObject As Object, ByVal BObject) As Boolean
+    Function CheckOverlap(ByRef AObject As Object, ByVal BObject As Object) As Boolean
         Return _
             CheckOverlap(AObject.left, AObject.top, AObject.width, AObject.height, _
             BObject.left, BObject.top, BObject.width, BObject.height)
@@ -327,7 +327,7 @@ Module MdlAllPurpose
     End Function
 
     'Rounds a decimal.
-    Function RoundDecimal(ByRef Number, ByRef Places As Byte) As Decimal
+    Function RoundDecimal(ByRef Number As Object, ByRef Places As Byte) As Decimal
         ' Math.Round on Decimal rounds to even, so 2.5 at 0 places gives 2. It throws for Places
         ' above 28.
         Return Math.Round(CDec(Number), Places)

@@ -808,6 +808,22 @@ Partial Public Class frmMain
     End Sub
 
     '******************************************************************************
+    'Procedure:  Sub DrawTopShadow / Sub DrawBottomShadow
+    'Purpose:  To shade the half of cell (X, Y) above / below the diagonal from its
+    '           bottom-left corner to its top-right corner
+    'Called by:  Draw
+    '******************************************************************************
+    Public Sub DrawTopShadow(ByRef G As Graphics, ByVal X As Integer, ByVal Y As Integer, ByVal RelX As Integer, ByVal RelY As Integer)
+        Dim Left As Integer = X * 32 + RelX, Top As Integer = Y * 32 + RelY
+        G.FillPolygon(myBuildingShadowBrush, New Point() {New Point(Left, Top), New Point(Left + 32, Top), New Point(Left, Top + 32)})
+    End Sub
+
+    Public Sub DrawBottomShadow(ByRef G As Graphics, ByVal X As Integer, ByVal Y As Integer, ByVal RelX As Integer, ByVal RelY As Integer)
+        Dim Left As Integer = X * 32 + RelX, Top As Integer = Y * 32 + RelY
+        G.FillPolygon(myBuildingShadowBrush, New Point() {New Point(Left + 32, Top), New Point(Left + 32, Top + 32), New Point(Left, Top + 32)})
+    End Sub
+
+    '******************************************************************************
     'Procedure:  Function PickCoast(ByVal X As Integer, ByVal Y As Integer, ByVal CoastArray() As Bitmap) As Bitmap
     'Purpose:  Chooses randomly a coast bitmap
     'Called by:  Draw
@@ -867,8 +883,8 @@ Partial Public Class frmMain
         ' The radar opacity slider sets the alpha of the pen.
         Pen = New Pen(Drawing.Color.FromArgb(myFrmOptions.trackRadarOpacity.Value, Color))
         G.DrawEllipse(Pen, T.X - 5, T.Y - 5, 10, 10)
-        G.DrawLine(Pen, T.X, T.Y, T.X + Math.Sin(Ship.GetAngle()) * 5, _
-            T.Y - Math.Cos(Ship.GetAngle()) * 5)
+        G.DrawLine(Pen, T.X, T.Y, CSng(T.X + Math.Sin(Ship.GetAngle()) * 5), _
+            CSng(T.Y - Math.Cos(Ship.GetAngle()) * 5))
     End Sub
 
     '******************************************************************************
