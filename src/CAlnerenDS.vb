@@ -52,10 +52,10 @@ Public Class CAlnerenDS
             myPath = Path
 
             Dim i As Integer
-            ' Scans back to the last "\" so myFile is the bare name, e.g. "Sounds\boom.wav" gives
-            ' "boom.wav". Without a "\", myFile is left unset.
+            ' Scans back to the last "\" or "/" so myFile is the bare name, e.g. "Sounds\boom.wav"
+            ' gives "boom.wav". Without either, myFile is left unset.
             For i = Path.Length To 1 Step -1
-                If Mid(Path, i, 1) = "\" Then
+                If Mid(Path, i, 1) = "\" Or Mid(Path, i, 1) = "/" Then
                     myFile = Right(Path, Path.Length - i)
                     Exit For
                 End If

@@ -218,55 +218,55 @@ Public Class CMap
     Public Sub New()
 
         'Dirt Ground
-        Tiles(0) = New CTile(True, App_Path() + "Data\DirtGround1.bmp", False, False, -1, Nothing)
+        Tiles(0) = New CTile(True, App_Path() + "Data/DirtGround1.bmp", False, False, -1, Nothing)
 
         'Buildings
-        Tiles(3) = New CTile(True, App_Path() + "Data\Shack1.bmp", True, False, 25, Nothing)
-        Tiles(4) = New CTile(True, App_Path() + "Data\Shack2.bmp", True, False, 25, Nothing)
-        Tiles(5) = New CTile(True, App_Path() + "Data\Shack3.bmp", False, False, 25, Nothing)
+        Tiles(3) = New CTile(True, App_Path() + "Data/Shack1.bmp", True, False, 25, Nothing)
+        Tiles(4) = New CTile(True, App_Path() + "Data/Shack2.bmp", True, False, 25, Nothing)
+        Tiles(5) = New CTile(True, App_Path() + "Data/Shack3.bmp", False, False, 25, Nothing)
 
         'Dirt Trees
-        Tiles(6) = New CTile(True, App_Path() + "Data\DirtTrees1.bmp", False, False, -1, Nothing)
-        Tiles(7) = New CTile(True, App_Path() + "Data\DirtTrees2.bmp", False, False, -1, Nothing)
+        Tiles(6) = New CTile(True, App_Path() + "Data/DirtTrees1.bmp", False, False, -1, Nothing)
+        Tiles(7) = New CTile(True, App_Path() + "Data/DirtTrees2.bmp", False, False, -1, Nothing)
 
         'Beacons
-        Tiles(8) = New CTile(True, App_Path() + "Data\DirtBeacon.bmp", False, False, 30, Nothing)
+        Tiles(8) = New CTile(True, App_Path() + "Data/DirtBeacon.bmp", False, False, 30, Nothing)
 
         'War Zone
-        Tiles(9) = New CTile(True, App_Path() + "Data\TechBuilding1.bmp", True, False, 100, Nothing)
-        Tiles(10) = New CTile(True, App_Path() + "Data\MetalRoofVertical.bmp", True, False, 50, Nothing)
-        Tiles(11) = New CTile(True, App_Path() + "Data\MetalRoofHorizontal.bmp", True, False, 50, Nothing)
+        Tiles(9) = New CTile(True, App_Path() + "Data/TechBuilding1.bmp", True, False, 100, Nothing)
+        Tiles(10) = New CTile(True, App_Path() + "Data/MetalRoofVertical.bmp", True, False, 50, Nothing)
+        Tiles(11) = New CTile(True, App_Path() + "Data/MetalRoofHorizontal.bmp", True, False, 50, Nothing)
 
         'Dirt Rocky
-        Tiles(12) = New CTile(True, App_Path() + "Data\DirtRocky1.bmp", False, False, -1, Nothing)
-        Tiles(13) = New CTile(True, App_Path() + "Data\DirtRocky2.bmp", False, False, -1, Nothing)
+        Tiles(12) = New CTile(True, App_Path() + "Data/DirtRocky1.bmp", False, False, -1, Nothing)
+        Tiles(13) = New CTile(True, App_Path() + "Data/DirtRocky2.bmp", False, False, -1, Nothing)
 
         'Dirt Bunker
-        Tiles(14) = New CTile(True, App_Path() + "Data\DirtBunker1.bmp", False, False, 30, Nothing)
+        Tiles(14) = New CTile(True, App_Path() + "Data/DirtBunker1.bmp", False, False, 30, Nothing)
 
         'Water Light
-        Tiles(15) = New CTile(True, App_Path() + "Data\WaterLight1.bmp", False, True, -1, Nothing)
-        Tiles(16) = New CTile(True, App_Path() + "Data\WaterLight2.bmp", False, True, -1, Nothing)
+        Tiles(15) = New CTile(True, App_Path() + "Data/WaterLight1.bmp", False, True, -1, Nothing)
+        Tiles(16) = New CTile(True, App_Path() + "Data/WaterLight2.bmp", False, True, -1, Nothing)
 
         'Tents
-        Tiles(19) = New CTile(True, App_Path() + "Data\DirtTent1.bmp", False, False, 10, Nothing)
+        Tiles(19) = New CTile(True, App_Path() + "Data/DirtTent1.bmp", False, False, 10, Nothing)
 
         'War Zone
-        Tiles(20) = New CTile(True, App_Path() + "Data\Shack1a.bmp", True, False, 25, Nothing)
-        Tiles(21) = New CTile(True, App_Path() + "Data\MetalRoofHorizontal2.bmp", True, False, 25, Nothing)
+        Tiles(20) = New CTile(True, App_Path() + "Data/Shack1a.bmp", True, False, 25, Nothing)
+        Tiles(21) = New CTile(True, App_Path() + "Data/MetalRoofHorizontal2.bmp", True, False, 25, Nothing)
 
         'Dirt Ground 2
-        Tiles(22) = New CTile(True, App_Path() + "Data\DirtGround2.bmp", False, False, -1, Nothing)
+        Tiles(22) = New CTile(True, App_Path() + "Data/DirtGround2.bmp", False, False, -1, Nothing)
 
         'Dirt Destroyed
-        Tiles(23) = New CTile(False, App_Path() + "Data\DirtDestroyed1.bmp", False, False, -1, Nothing)
+        Tiles(23) = New CTile(False, App_Path() + "Data/DirtDestroyed1.bmp", False, False, -1, Nothing)
 
         'Ground targets
-        Tiles(24) = New CTile(False, App_Path() + "Data\BravoAAGun1.bmp", False, False, 0, BaseGroundTargets(0))
-        Tiles(25) = New CTile(False, App_Path() + "Data\BravoAAGun2.bmp", False, False, 0, BaseGroundTargets(1))
+        Tiles(24) = New CTile(False, App_Path() + "Data/BravoAAGun1.bmp", False, False, 0, BaseGroundTargets(0))
+        Tiles(25) = New CTile(False, App_Path() + "Data/BravoAAGun2.bmp", False, False, 0, BaseGroundTargets(1))
 
         'Bonus shed
-        Tiles(26) = New CTile(False, App_Path() + "Data\BonusShed.bmp", False, False, 500, Nothing)
+        Tiles(26) = New CTile(False, App_Path() + "Data/BonusShed.bmp", False, False, 500, Nothing)
 
         'Generate
         Tiles(3).AddSpawnAdjacent(Tiles(4), 0.1, 0.1, 0.1, 0.1)

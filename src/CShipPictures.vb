@@ -16,7 +16,7 @@ Public Class CShipPictures
     End Sub
 
     Private Function SetPicture(ByVal PictureFileName As String, ByVal GeneratePictures As Boolean) As Boolean
-        Dim FilePath As String = App_Path() & "Data\" & PictureFileName
+        Dim FilePath As String = App_Path() & "Data/" & PictureFileName
         Dim BasePicture As New Bitmap(FilePath)
 
         ' Magenta, 255, 0, 255, is the transparent colour in every ship picture and cache file.
@@ -24,7 +24,7 @@ Public Class CShipPictures
         myBitmaps(0) = New CStaticBitmap(BasePicture)
         myFileName = Path.GetFileNameWithoutExtension(FilePath)
 
-        Dim DirectoryPath As String = Path.GetDirectoryName(FilePath) & "\Cache\" & Path.GetFileNameWithoutExtension(FilePath)
+        Dim DirectoryPath As String = Path.GetDirectoryName(FilePath) & "/Cache/" & Path.GetFileNameWithoutExtension(FilePath)
         Dim Extension As String = Path.GetExtension(FilePath)
 
         ' Check if the cached pictures exist. If they don't, force them to generate.
@@ -36,7 +36,7 @@ Public Class CShipPictures
 retry:
                 Dim Picture As Bitmap
                 Picture = SquareCrop(Rotate(BasePicture, I * DrawnAnglesDivision), 0)
-                Picture.Save(App_Path() & "Data\Cache\" & myFileName & I & ".bmp", ImageFormat.Bmp)
+                Picture.Save(App_Path() & "Data/Cache/" & myFileName & I & ".bmp", ImageFormat.Bmp)
                 Picture.MakeTransparent(Color.FromArgb(255, 0, 255))
                 myBitmaps(I) = New CStaticBitmap(Picture)
             Else

@@ -6,7 +6,7 @@ Public Class frmHangar
     Public Overloads Sub Show()
 
         'Starts music
-        Music_Play(App_Path() & "Data\Raptor_Shop.mid")
+        Music_Play(App_Path() & "Data/Raptor_Shop.mid")
 
         'Sets the number of the mission, so you can fly it with the right one
         lblFly.Text = "Fly Mission " & You.MissionsFlown + 1

@@ -24,15 +24,15 @@ Partial Public Class frmMain
         Coast4 = LoadCoast(4)
         Coast6 = LoadCoast(6)
 
-        myPhaseShieldIcon = New Bitmap(App_Path() & "Data\PhaseShieldIcon.bmp")
+        myPhaseShieldIcon = New Bitmap(App_Path() & "Data/PhaseShieldIcon.bmp")
         ' Magenta marks transparent pixels in the game's bitmaps.
         myPhaseShieldIcon.MakeTransparent(Color.FromArgb(255, 0, 255))
-        myMegabombIcon = New Bitmap(App_Path() & "Data\MegabombIcon.bmp")
+        myMegabombIcon = New Bitmap(App_Path() & "Data/MegabombIcon.bmp")
         myMegabombIcon.MakeTransparent(Color.FromArgb(255, 0, 255))
 
         SoundPlayer = New CAlnerenDS(Me, False)
         SoundPlayer.SetChannels(16)
-        SoundPlayer.AddSounds(App_Path() & "Data\", "*.wav", False, False)
+        SoundPlayer.AddSounds(App_Path() & "Data/", "*.wav", False, False)
 
         Dim ScreenArea As Rectangle = System.Windows.Forms.Screen.GetBounds(New System.Drawing.Point(Me.Left, Me.Top))
         ' The window is at most 1024 by 768, smaller on small screens, and centred.
@@ -131,7 +131,7 @@ Partial Public Class frmMain
     Public Function LoadCoast(ByVal Dire As Byte) As Bitmap()
         Dim fileArray() As String
 
-        fileArray = System.IO.Directory.GetFiles(App_Path() & "Data\", "Coast" & Dire & "Overlay*.bmp")
+        fileArray = System.IO.Directory.GetFiles(App_Path() & "Data/", "Coast" & Dire & "Overlay*.bmp")
 
         Dim i As Integer
         ' Same length as the file list. Directory.GetFiles does not promise an order, so which
@@ -474,7 +474,7 @@ Partial Public Class frmMain
         If Not Music_IsPlaying() Then
             ' Picks one of "Level 1" to "Level 8".mid.
             Dim newTrack As Integer = Random.Next() Mod 8 + 1
-            Music_Play(App_Path() & "Data\Level " & newTrack & ".mid")
+            Music_Play(App_Path() & "Data/Level " & newTrack & ".mid")
         End If 'Music
 
         myTickTime = Environment.TickCount - StartTime

@@ -700,7 +700,7 @@ Module mdlMain
         myFrmLoader.Refresh()
 
         ' The music starts before the main menu's message loop begins.
-        Music_Play(App_Path() & "Data\Raptor_Theme.mid")
+        Music_Play(App_Path() & "Data/Raptor_Theme.mid")
 
         'Start of the game
         Application.Run(myfrmMainMenu)
@@ -720,7 +720,7 @@ Module mdlMain
             System.IO.File.Delete("RemoveCache.txt")
             ' GetFiles throws if Data\Cache does not exist. It lists only the top-level files, not
             ' subdirectories. An empty folder gives UBound -1, so the loop does not run.
-            Files = System.IO.Directory.GetFiles("Data\Cache")
+            Files = System.IO.Directory.GetFiles("Data/Cache")
             For Count = 0 To UBound(Files)
                 System.IO.File.Delete(Files(Count))
             Next Count
