@@ -340,6 +340,7 @@ Partial Public Class frmMain
         AddShip(Boss)
 
         myBossSpawnedYet = True
+        myBossApproaching = Environment.TickCount + 5000
     End Sub
 
     '--------------------------------------------------------------------
