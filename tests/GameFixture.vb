@@ -1,0 +1,42 @@
+Imports System.Reflection
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Starts the game once for all tests as Sub Main does, with a cache to clear, and runs the
+''' mission window's own Load handler, which sets up the sound player.
+''' </summary>
+Public Class GameFixture
+    Public Sub New()
+        IO.File.WriteAllText(App_Path() & "Data/Cache/Stale.bmp", "")
+        IO.File.WriteAllText("RemoveCache.txt", "")
+        mdlMain.Load()
+        Handler(myFrmMain, "Form1_Load")
+    End Sub
+End Class
+
+<CollectionDefinition("Game")>
+Public Class GameCollection
+    Implements ICollectionFixture(Of GameFixture)
+End Class
+
+Public Module Helpers
+    Private Const Members As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance
+
+    ''' <summary>
+    ''' Runs a form's event handler, as a click or load does.
+    ''' </summary>
+    Public Sub Handler(ByVal Form As Object, ByVal Name As String)
+        Form.GetType().GetMethod(Name, Members).Invoke(Form, New Object() {Form, EventArgs.Empty})
+    End Sub
+
+    Public Function Field(ByVal Owner As Object, ByVal Name As String) As Object
+        Return Owner.GetType().GetField(Name, Members).GetValue(Owner)
+    End Function
+
+    Public Sub ClearPools()
+        ReDim Projectiles(66)
+        ReDim Explosions(49)
+        MegabombFlash = 0
+    End Sub
+End Module
