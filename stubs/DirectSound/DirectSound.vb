@@ -14,14 +14,11 @@ End Namespace
 
 Namespace Microsoft.DirectX.DirectSound
     Public Enum CooperativeLevel
-        Normal = 1
         Priority = 2
-        WritePrimary = 3
     End Enum
 
     Public Enum BufferPlayFlags
         [Default] = 0
-        Looping = 1
     End Enum
 
     Public Class Device
