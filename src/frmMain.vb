@@ -815,12 +815,12 @@ Partial Public Class frmMain
     'Called by:  Draw
     '******************************************************************************
     Public Sub DrawTopShadow(ByRef G As Graphics, ByVal X As Integer, ByVal Y As Integer, ByVal RelX As Integer, ByVal RelY As Integer)
-        Dim Left As Integer = X * 32 + RelX, Top As Integer = Y * 32 + RelY
+        Dim Left As Integer = Map.Cells(X, Y).DrawX(RelX), Top As Integer = Map.Cells(X, Y).DrawY(RelY)
         G.FillPolygon(myBuildingShadowBrush, New Point() {New Point(Left, Top), New Point(Left + 32, Top), New Point(Left, Top + 32)})
     End Sub
 
     Public Sub DrawBottomShadow(ByRef G As Graphics, ByVal X As Integer, ByVal Y As Integer, ByVal RelX As Integer, ByVal RelY As Integer)
-        Dim Left As Integer = X * 32 + RelX, Top As Integer = Y * 32 + RelY
+        Dim Left As Integer = Map.Cells(X, Y).DrawX(RelX), Top As Integer = Map.Cells(X, Y).DrawY(RelY)
         G.FillPolygon(myBuildingShadowBrush, New Point() {New Point(Left + 32, Top), New Point(Left + 32, Top + 32), New Point(Left, Top + 32)})
     End Sub
 
