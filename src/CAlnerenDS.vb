@@ -102,6 +102,7 @@ Public Class CAlnerenDS
         End Function
 
         Public Sub CloneSound(ByRef Another As CSound)
+            DisposeBuffers()
             my3D = Another.my3D
             myPath = Another.myPath
             myFile = Another.myFile
@@ -131,10 +132,10 @@ Public Class CAlnerenDS
 
         ''' <summary>
         ''' Scales the current volume, which DirectSound keeps in hundredths of a decibel from
-        ''' -10000 to 0.
+        ''' -10000 to 0, by adding 2000 * Log10 of the factor; one half lowers it by about 6 dB.
         ''' </summary>
         Public Sub SetVolume(ByVal Percentage As Single)
-            myBuffer.Volume *= Percentage
+            myBuffer.Volume = Math.Min(0, Math.Max(-10000, myBuffer.Volume + 2000 * Math.Log10(Percentage)))
         End Sub
 
         ''' <summary>
@@ -176,7 +177,7 @@ Public Class CAlnerenDS
         End Sub
 
         Public Sub Pause()
-            mySecondaryBuffer.Stop()
+            If mySecondaryBuffer IsNot Nothing Then mySecondaryBuffer.Stop()
             If my3D Then myBuffer.Stop()
         End Sub
 

@@ -305,6 +305,29 @@ Public Class JobTests
         myFrmOptions.chkSound.Checked = True
         Sound_Play(BaseWeapons(0).Sound)
         Assert.False(SoundPlayer.GetSoundByPartOfFile(BaseWeapons(0).Sound).Stopped)
+
+        ' A channel that played a sound with no samples, once stopped, plays the next sound.
+        Dim Empty As String = App_Path() & "Empty.wav"
+        Using W As New BinaryWriter(File.Create(Empty))
+            W.Write("RIFF".ToCharArray()) : W.Write(28) : W.Write("WAVEfmt ".ToCharArray()) : W.Write(8)
+            W.Write(&H10001) : W.Write(8000) : W.Write("data".ToCharArray()) : W.Write(0)
+        End Using
+        SoundPlayer.AddSound(Empty, False, False)
+        Dim Channel As CAlnerenDS.CSound = SoundPlayer.ChannelSound(SoundPlayer.GetSoundByFile("Empty.wav"))
+        Channel.Play()
+        Assert.True(Channel.Stopped)
+        Assert.Same(Channel, SoundPlayer.ChannelSound(SoundPlayer.GetSoundByPartOfFile(BaseWeapons(0).Sound)))
+        Channel.Play()
+        Assert.False(Channel.Stopped)
+
+        ' A 3D sound pauses without a plain buffer, and half its volume is 6 dB less.
+        Dim Sound3D As New CAlnerenDS.CSound(SoundPlayer)
+        Sound3D.FromFile(SoundPlayer.GetSoundByPartOfFile(BaseWeapons(0).Sound).GetPath, False, True)
+        Sound3D.Play()
+        Sound3D.Pause()
+        Assert.True(Sound3D.Stopped)
+        Sound3D.SetVolume(0.5F)
+        Assert.Equal(-602, Sound3D.GetVolume)
     End Sub
 
     <Fact>
