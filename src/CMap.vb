@@ -373,7 +373,7 @@ Public Class CMap
         Dim I As Integer
         For I = 1 To UBound(Tiles) * 10
             Dim Tile As CTile = Tiles(Random.Next() Mod (UBound(Tiles) + 1))
-            If Tile Is Nothing Then Exit Sub
+            If Tile Is Nothing Then Continue For
             If Tile.GetBaseGroundTarget IsNot Nothing Then
                 If Tile.GetBaseGroundTarget.GetChallengeRating <= MaximumChallengeRating Then
                     Dim X As Integer, Y As Integer

@@ -201,6 +201,13 @@ Public Class JobTests
         Assert.True(Target.GetHP >= 100)
         Assert.Contains(You.Raptor, Live)
         Assert.True(You.Raptor.PositionY >= Math.Floor(Map.GetHeight * 0.93) * 32)
+
+        ' Each call places one ground target, whatever empty tile slots it draws first.
+        Map.NewMap(60, 220)
+        For I As Integer = 1 To 10
+            Map.Generate_RandomGroundTarget(Integer.MaxValue, "Lithos")
+        Next
+        Assert.Equal(10, Map.Cells.Cast(Of CMap.CCell).Count(Function(C) C.GetGroundTarget IsNot Nothing))
     End Sub
 
     <Fact>
