@@ -100,7 +100,8 @@ Public Class CProjectile
         mySpeed += myBaseWeapon.SpeedIncreaseRate
 
         If myRangeLeft <= 0 Then
-            Detonate()
+            ' A hit during the moves above has already detonated the projectile.
+            If Not myHit Then Detonate()
             ' This is set after Detonate, so IsDead stays False for one more tick and the finished
             ' beam is drawn once.
             If myBaseWeapon.WeaponType = WeaponTypes.Ray Then

@@ -225,6 +225,7 @@ Public Class JobTests
         Shot.Tick()
         Assert.Equal(0, Target.GetPhaseShieldsAmount)
         Assert.Equal(Target.MaxArmor - 10, Target.Armor)
+        Assert.Equal(1, Explosions.Count(Function(E) Not Explosion_Dead(E)))
     End Sub
 
     <Fact>
