@@ -944,10 +944,10 @@ Partial Public Class frmMain
 
     Private Sub Form1_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
         Select Case e.KeyCode
-            Case Keys.Up : myUpDown = False
-            Case Keys.Down : myDownDown = False
-            Case Keys.Left : myLeftDown = False
-            Case Keys.Right : myRightDown = False
+            Case Keys.Up, Keys.NumPad8 : myUpDown = False
+            Case Keys.Down, Keys.NumPad2 : myDownDown = False
+            Case Keys.Left, Keys.NumPad4 : myLeftDown = False
+            Case Keys.Right, Keys.NumPad6 : myRightDown = False
             Case Keys.ShiftKey, Keys.Insert, Keys.NumPad0 : myStrafeDown = False
             Case Keys.C : myShootDown = False
             Case Keys.X : myShootGroundDown = False

@@ -24,10 +24,10 @@ Public Module Helpers
     Private Const Members As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance
 
     ''' <summary>
-    ''' Runs a form's event handler, as a click or load does.
+    ''' Runs a form's event handler, as a click, key or load does.
     ''' </summary>
-    Public Sub Handler(ByVal Form As Object, ByVal Name As String)
-        Form.GetType().GetMethod(Name, Members).Invoke(Form, New Object() {Form, EventArgs.Empty})
+    Public Sub Handler(ByVal Form As Object, ByVal Name As String, Optional ByVal Args As EventArgs = Nothing)
+        Form.GetType().GetMethod(Name, Members).Invoke(Form, New Object() {Form, If(Args, EventArgs.Empty)})
     End Sub
 
     Public Function Field(ByVal Owner As Object, ByVal Name As String) As Object
