@@ -30,10 +30,10 @@ Public Class frmMainMenu
         ' The dialog starts in the application folder and lists only .r2p files.
         OpenFileDialog.InitialDirectory = App_Path()
         If OpenFileDialog.ShowDialog = DialogResult.OK Then
-            ' You is replaced before loading, so after a failed load it holds this new, unloaded
-            ' CYou, not the previous pilot.
-            You = New CYou
-            If You.Load(OpenFileDialog.FileName) Then
+            ' The file is loaded into a new CYou, which replaces You only when the load succeeds.
+            Dim Loaded As New CYou
+            If Loaded.Load(OpenFileDialog.FileName) Then
+                You = Loaded
                 'Game Loaded
                 Me.Hide()
                 myFrmHangar.Show()

@@ -34,6 +34,22 @@ Public Module Helpers
         Return Owner.GetType().GetField(Name, Members).GetValue(Owner)
     End Function
 
+    ''' <summary>
+    ''' Runs Run while a timer presses the default button of each window that it opens with one
+    ''' of these captions, as a user answers a message box or a file dialog.
+    ''' </summary>
+    Public Sub Answering(ByVal Run As Action, ByVal ParamArray Captions() As String)
+        Dim Answer As New Timer With {.Interval = 100}
+        AddHandler Answer.Tick, Sub()
+                                    For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                        If Captions.Contains(F.Text) Then F.AcceptButton.PerformClick()
+                                    Next
+                                End Sub
+        Answer.Start()
+        Run()
+        Answer.Stop()
+    End Sub
+
     Public Sub ClearPools()
         ReDim Projectiles(66)
         ReDim Explosions(49)

@@ -83,6 +83,12 @@ Public Class JobTests
         Dim Neither As String = App_Path() & "Neither.r2p"
         File.WriteAllBytes(Neither, New Byte() {1, 2, 3})
         Assert.False(New CYou().Load(Neither))
+
+        ' Chosen from the main menu, it fails to load and the pilot in session stays.
+        Dim Pilot As CYou = You
+        myfrmMainMenu.OpenFileDialog.FileName = Neither
+        Answering(Sub() Handler(myfrmMainMenu, "cmdLoad_Click"), "Load Game", "Load")
+        Assert.Same(Pilot, You)
     End Sub
 
     <Fact>
@@ -290,18 +296,10 @@ Public Class JobTests
     End Sub
 
     ''' <summary>
-    ''' Flies the mission through the game loop, closing its message box as a user would.
+    ''' Flies the mission through the game loop, answering its message box as a user would.
     ''' </summary>
     Private Sub FlyUntilMessage(ByVal Caption As String)
-        Dim Closer As New Timer With {.Interval = 100}
-        AddHandler Closer.Tick, Sub()
-                                    For Each F As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                        If F.Text = Caption Then F.Close()
-                                    Next
-                                End Sub
-        Closer.Start()
-        myFrmMain.Show()
-        Closer.Stop()
+        Answering(AddressOf myFrmMain.Show, Caption)
         myFrmHangar.Hide()
     End Sub
 
