@@ -98,6 +98,7 @@ Module MdlAllPurpose
             Print(1, Data)
             FileClose(1)
         Catch ex As IOException
+            FileClose(1)
 
         End Try
     End Sub
@@ -446,19 +447,21 @@ Module MdlAllPurpose
         'Locks the mutex.
         Public Sub Lock()
             ' Lock does not wait. Nested calls raise the count, and each one needs its own Unlock.
-            myLocked += 1
+            Interlocked.Increment(myLocked)
         End Sub
 
         'Waits for the mutex to become unlocked and
         'then locks the mutex.
         Public Sub WaitLock()
-            Wait()
-            Lock()
+            ' The count goes from zero to one in one step, so only one waiting thread takes it.
+            Do
+                Wait()
+            Loop Until Interlocked.CompareExchange(myLocked, 1, 0) = 0
         End Sub
 
         'Unlocks the mutex.
         Public Sub Unlock()
-            myLocked -= 1
+            Interlocked.Decrement(myLocked)
         End Sub
     End Class
 
@@ -486,6 +489,7 @@ Module MdlAllPurpose
             Public Sub ReadStream(ByRef IOStream As Stream)
                 '------ How big is the stream?
                 mySize = CInt(IOStream.Length)
+                If mySize > myBytes.Length Then ReDim myBytes(mySize - 1)
 
                 '------ Read the stream.
                 IOStream.Read(myBytes, 0, mySize)
@@ -884,7 +888,7 @@ Module MdlAllPurpose
 
         'Sets the text of the tooltip.
         Public Sub SetText(ByRef Text As String)
-            Dim Height As Integer, Width As Integer, HeightMultipler As Integer, Look2 As Integer
+            Dim Height As Integer, Width As Integer, HeightMultipler As Integer, Look2 As Integer = -1
 
             '------ Set the text.
             myLabel.Text = Text
