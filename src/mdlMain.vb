@@ -435,7 +435,7 @@ Module mdlMain
         BaseBosses(3).AddWeaponSlot(BaseWeapons(12), 0.33)
         BaseBosses(3).AddWeaponSlot(BaseWeapons(7), 0.1)
         BaseBosses(3).AddWeaponSlot(BaseWeapons(11), 0.5)
-        BaseBosses(3).AddWeaponSlot(BaseWeapons(11), 0.5)
+        BaseBosses(3).AddWeaponSlot(BaseWeapons(11), -0.5)
 
         myFrmLoader.AddMessage("Loading Boss 6...")
         BaseBosses(4) = New CBaseShip("BravoBossG.bmp", 1100, 3, 7, ToRadians(5))
