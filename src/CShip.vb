@@ -397,7 +397,9 @@ Public Class CShip
         Dim Top As Integer = PositionY - (myCurrentPicture.GetHeight / 2) + RelativeTop + 64
 
         If CheckOverlap(Left, Top, myCurrentPicture.GetWidth, myCurrentPicture.GetHeight, 0, 0, Size.Width, Size.Height) Then
-            G.FillEllipse(New SolidBrush(Color.FromArgb(66, 0, 0, 0)), Left, Top, myCurrentPicture.GetWidth, myCurrentPicture.GetHeight)
+            Using ShadowBrush As New SolidBrush(Color.FromArgb(66, 0, 0, 0))
+                G.FillEllipse(ShadowBrush, Left, Top, myCurrentPicture.GetWidth, myCurrentPicture.GetHeight)
+            End Using
         End If
     End Sub
 

@@ -34,8 +34,9 @@ Public Class CShipPictures
             ' If we should generate new rotated pictures
             If GeneratePictures Then
 retry:
-                Dim Picture As Bitmap
-                Picture = SquareCrop(Rotate(BasePicture, I * DrawnAnglesDivision), 0)
+                Dim Picture As Bitmap, Rotated As Bitmap = Rotate(BasePicture, I * DrawnAnglesDivision)
+                Picture = SquareCrop(Rotated, 0)
+                Rotated.Dispose()
                 Picture.Save(App_Path() & "Data/Cache/" & myFileName & I & ".bmp", ImageFormat.Bmp)
                 Picture.MakeTransparent(Color.FromArgb(255, 0, 255))
                 myBitmaps(I) = New CStaticBitmap(Picture)
@@ -66,6 +67,7 @@ retry:
         Dim NewGraphics As Graphics = Graphics.FromImage(NewPicture)
 
         NewGraphics.Clear(Color.FromArgb(255, 0, 255))
+        NewGraphics.Dispose()
 
         For X As Integer = 0 To BaseBitmap.Width - 1
             For Y As Integer = 0 To BaseBitmap.Height - 1
@@ -145,6 +147,7 @@ retry:
         End If
         Dim NewGraphics As Graphics = Graphics.FromImage(NewBitmap)
         NewGraphics.Clear(Color.FromArgb(255, 0, 255))
+        NewGraphics.Dispose()
 
         For X As Integer = Left To Right
             For Y As Integer = Top To Bottom

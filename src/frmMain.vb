@@ -732,12 +732,14 @@ Partial Public Class frmMain
 
         ' Five dots spaced evenly along the heading, e.g. length 50 places them every 10% of the
         ' client height.
+        Dim AimingAidBrush As New SolidBrush(AimingAidColor)
         For j = 1 To 5
-            G.FillEllipse(New SolidBrush(AimingAidColor), _
+            G.FillEllipse(AimingAidBrush, _
                 CSng(((j / 5) * ClientSize.Height * MddArea) * myRaptorSin + X + myDrawRelX - 2), _
                 CSng(-((j / 5) * ClientSize.Height * MddArea) * myRaptorCos + Y + myDrawRelY), _
                 4, 4)
         Next j
+        AimingAidBrush.Dispose()
 
         '--------------------------------------------------------------------
         'Draw status bars
@@ -774,7 +776,7 @@ Partial Public Class frmMain
         Next X
 
         G.DrawString("+$" & You.MoneyGained, myDrawFont, Brushes.Orange, _
-            ClientSize.Width / 2 - G.MeasureString(You.Money, myDrawFont).Width / 2, 0)
+            ClientSize.Width / 2 - G.MeasureString("+$" & You.MoneyGained, myDrawFont).Width / 2, 0)
 
         ' Blinks: visible for 250 ms of every 500.
         If myBossApproaching > Environment.TickCount AndAlso _
@@ -886,6 +888,7 @@ Partial Public Class frmMain
         G.DrawEllipse(Pen, T.X - 5, T.Y - 5, 10, 10)
         G.DrawLine(Pen, T.X, T.Y, CSng(T.X + Math.Sin(Ship.GetAngle()) * 5), _
             CSng(T.Y - Math.Cos(Ship.GetAngle()) * 5))
+        Pen.Dispose()
     End Sub
 
     '******************************************************************************
@@ -903,6 +906,7 @@ Partial Public Class frmMain
         T = RadarCoordinatesFor(myTargetCell.GetX() * 32, myTargetCell.GetY() * 32)
         Pen = New Pen(Drawing.Color.FromArgb(myFrmOptions.trackRadarOpacity.Value, myDrawTargetPen.Color))
         G.DrawRectangle(Pen, T.X - 5, T.Y - 5, 10, 10)
+        Pen.Dispose()
     End Sub
 
     '******************************************************************************
