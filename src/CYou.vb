@@ -74,14 +74,14 @@ Public Class CYou
         V = New BinaryReader(New FileStream(FileName, FileMode.Open))
 
         Try
-            Dim V1, V2 As Byte
-            V1 = V.ReadByte
-            V2 = V.ReadByte
+            Dim HeaderMonth, HeaderDay As Byte
+            HeaderMonth = V.ReadByte
+            HeaderDay = V.ReadByte
 
-            Dim V3 As Int32
-            V3 = V.ReadInt32
+            Dim HeaderYear As Int32
+            HeaderYear = V.ReadInt32
 
-            If (V1 = 6 And V2 = 18 And V3 = 2006) Or (V1 = 9 And V2 = 15 And V3 = 2007) Then
+            If (HeaderMonth = 6 And HeaderDay = 18 And HeaderYear = 2006) Or (HeaderMonth = Version_Month And HeaderDay = Version_Day And HeaderYear = Version_Year) Then
                 ' At this point the reader has already passed the six header bytes.
                 Load = Load_6_18_2006(V)
                 V.Close()
@@ -249,9 +249,9 @@ Public Class CYou
         V = New BinaryWriter(New FileStream(FileName, FileMode.Create))
 
         ' This header value is one of the two that Load accepts for the newer layout.
-        V.Write(CByte(9))
-        V.Write(CByte(15))
-        V.Write(CInt(2007))
+        V.Write(Version_Month)
+        V.Write(Version_Day)
+        V.Write(Version_Year)
 
         V.Write(Name)
         V.Write(Callsign)

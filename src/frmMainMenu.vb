@@ -61,6 +61,6 @@ Public Class frmMainMenu
     End Sub
 
     Private Sub frmMainMenu_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        lblVersion.Text = "V" & CByte(9) & "/" & CByte(15) & "/" & CInt(2007)
+        lblVersion.Text = "V" & Version_Month & "/" & Version_Day & "/" & Version_Year
     End Sub
 End Class
