@@ -116,13 +116,13 @@ Public Class frmShop
                 lblHave.Text = You.Raptor.Armor & "/" & You.Raptor.MaxArmor
 
             Case "Reinforce Armor"
-                lblHave.Text = You.Raptor.MaxArmor & "/" & 500
+                lblHave.Text = You.Raptor.MaxArmor & "/" & CYou.MaxArmor
 
             Case "Upgrade Engines"
-                lblHave.Text = You.Raptor.MaxSpeed & "/" & 25
+                lblHave.Text = You.Raptor.MaxSpeed & "/" & CYou.MaxSpeed
 
             Case "Upgrade Turning Speed"
-                lblHave.Text = ToDegrees(You.Raptor.TurnSpeed) & "/" & 20 & " degrees"
+                lblHave.Text = ToDegrees(You.Raptor.TurnSpeed) & "/" & CYou.MaxTurnSpeed & " degrees"
 
             Case "Phase Shield"
                 lblHave.Text = You.Raptor.GetPhaseShields & "/5"
@@ -192,7 +192,7 @@ Public Class frmShop
 
                     Case "Reinforce Armor"
 
-                        If You.Raptor.MaxArmor < 500 Then
+                        If You.Raptor.MaxArmor < CYou.MaxArmor Then
                             You.Money = You.Money - myShopItems(myCurrentItem).GetCost
 
                             You.Raptor.MaxArmor = You.Raptor.MaxArmor + 5
@@ -204,7 +204,7 @@ Public Class frmShop
                         End If
 
                     Case "Upgrade Engines"
-                        If You.Raptor.MaxSpeed < 25 Then
+                        If You.Raptor.MaxSpeed < CYou.MaxSpeed Then
                             You.Money = You.Money - myShopItems(myCurrentItem).GetCost
                             You.Raptor.MaxSpeed = You.Raptor.MaxSpeed + 1
                             ShowItem() : UpdateMoney()
