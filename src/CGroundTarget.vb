@@ -15,11 +15,11 @@ Public Class CGroundTarget
 
     Public Function GetX() As Integer
         ' Cells are 32 pixels wide and this returns the cell centre: cell 3 gives 112.
-        Return myCell.GetX * 32 + 16
+        Return myCell.GetX * CellSize + 16
     End Function
 
     Public Function GetY() As Integer
-        Return myCell.GetY * 32 + 16
+        Return myCell.GetY * CellSize + 16
     End Function
 
     Public Function GetArmor() As Integer
@@ -45,8 +45,8 @@ Public Class CGroundTarget
         Dim Pict As CStaticBitmap = Nothing
         myBaseGroundTarget.TurretPictures.GetPicture(myAngle, Pict)
         ' Placed from the cell's top-left corner plus the offset, centred on the picture.
-        X = CInt(RelativeX + myCell.GetX * 32 + myBaseGroundTarget.OffsetX - Pict.GetWidth / 2)
-        Y = CInt(RelativeY + myCell.GetY * 32 + myBaseGroundTarget.OffsetY - Pict.GetHeight / 2)
+        X = CInt(RelativeX + myCell.GetX * CellSize + myBaseGroundTarget.OffsetX - Pict.GetWidth / 2)
+        Y = CInt(RelativeY + myCell.GetY * CellSize + myBaseGroundTarget.OffsetY - Pict.GetHeight / 2)
         Pict.DrawImageUnscaled(G, X, Y)
     End Sub
 

@@ -37,11 +37,11 @@ Public Class CMap
         End Function
 
         Public Function DrawX(ByVal RelativeLeft As Integer) As Integer
-            Return myX * 32 + RelativeLeft
+            Return myX * CellSize + RelativeLeft
         End Function
 
         Public Function DrawY(ByVal RelativeTop As Integer) As Integer
-            Return myY * 32 + RelativeTop
+            Return myY * CellSize + RelativeTop
         End Function
 
         Public Sub Draw(ByRef G As Graphics, ByVal RelativeLeft As Integer, ByVal RelativeTop As Integer)
@@ -108,13 +108,13 @@ Public Class CMap
         Public Sub Explode()
             Dim I As Integer
             'Area
-            Dim Left As Integer = myX * 32
-            Dim Top As Integer = myY * 32
+            Dim Left As Integer = myX * CellSize
+            Dim Top As Integer = myY * CellSize
             'Explosions
             For I = 1 To 5
                 ' Mod 3 + 1 picks explosion 1 to 3; the upper bounds are exclusive, so each blast
                 ' lands inside the 32-pixel cell.
-                Call mdlMain.Explode(BaseExplosions(Random.Next Mod 3 + 1), Random.Next(Left, Left + 32), Random.Next(Top, Top + 32))
+                Call mdlMain.Explode(BaseExplosions(Random.Next Mod 3 + 1), Random.Next(Left, Left + CellSize), Random.Next(Top, Top + CellSize))
             Next I
             Sound_Play("explosion2.wav")
             'Structure

@@ -77,7 +77,7 @@ Public Class CProjectile
         ' Moving in sub-steps keeps fast shots from skipping past thin targets. There is one step
         ' per roughly 21 units of speed, at least one, rounded to an integer. For example, speed
         ' 64 gives 3 steps of 21.33 and speed 40 gives 2 steps of 20.
-        _SpeedX = Math.Max(mySpeed / 32 * 1.5, 1)
+        _SpeedX = Math.Max(mySpeed / CellSize * 1.5, 1)
         SpeedX = mySpeed / _SpeedX
         For I = 1 To _SpeedX
             ' Move towards its direction
@@ -156,8 +156,8 @@ Public Class CProjectile
         Dim CellX As Integer, CellY As Integer
 
         ' Detect which cell it's within
-        CellX = Math.Floor(myX / 32)
-        CellY = Math.Floor(myY / 32)
+        CellX = Math.Floor(myX / CellSize)
+        CellY = Math.Floor(myY / CellSize)
         ' Off-map cells can't be hit, and the projectile keeps flying.
         If Map.InBounds(CellX, CellY) = False Then
             Return False
@@ -204,7 +204,7 @@ Public Class CProjectile
             For I = 0 To UBound(Ships)
                 If Ship_Dead(Ships(I)) = False Then
                     ' The ship radius is 12 cells, which is 384 pixels from the blast.
-                    If Real2DDistance(Ships(I).PositionX, Ships(I).PositionY, myX, myY) < (DamageRadius * 32) Then
+                    If Real2DDistance(Ships(I).PositionX, Ships(I).PositionY, myX, myY) < (DamageRadius * CellSize) Then
                         Call Explode_Fire(Ships(I).PositionX, Ships(I).PositionY)
                         ' Megabomb ship damage is applied without a shooter.
                         Ships(I).ReceiveDamage(myBaseWeapon.Damage)
@@ -213,8 +213,8 @@ Public Class CProjectile
             Next I
 
             ' Damage buildings
-            CellX = Math.Floor(myX / 32)
-            CellY = Math.Floor(myY / 32)
+            CellX = Math.Floor(myX / CellSize)
+            CellY = Math.Floor(myY / CellSize)
             For I = CellX - DamageRadius To CellX + DamageRadius
                 For J = CellY - DamageRadius To CellY + DamageRadius
                     If Map.InBounds(I, J) = True Then
@@ -223,7 +223,7 @@ Public Class CProjectile
                         If Real2DDistance(I, J, CellX, CellY) <= DamageRadius Then
                             If Map.Cells(I, J).GetHP > 0 Then
                                 ' This targets the centre of the 32-pixel cell.
-                                Call Explode_Fire(I * 32 + 16, J * 32 + 16)
+                                Call Explode_Fire(I * CellSize + 16, J * CellSize + 16)
                                 Map.Cells(I, J).ReceiveDamage(myBaseWeapon.Damage)
                             End If
                         End If

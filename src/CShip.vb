@@ -463,8 +463,8 @@ Public Class CShip
     Public Sub Tick(ByRef StoreAutoPiloted As Boolean)
         ' The map is in tiles of 32 pixels; within two tiles of an edge the ship keeps turning
         ' left and speeding up until it is back inside.
-        Dim MapX As Integer = Math.Floor(PositionX / 32)
-        Dim MapY As Integer = Math.Floor(PositionY / 32)
+        Dim MapX As Integer = Math.Floor(PositionX / CellSize)
+        Dim MapY As Integer = Math.Floor(PositionY / CellSize)
 
         If MapX <= 1 Or MapY <= 1 Or MapX >= Map.GetWidth - 1 Or MapY >= Map.GetHeight - 1 Then
             ThrottleUp()
@@ -477,10 +477,10 @@ Public Class CShip
         End If
 
         If MapX < 0 Then PositionX = 0
-        If MapX > Map.GetWidth Then PositionX = Map.GetWidth * 32
+        If MapX > Map.GetWidth Then PositionX = Map.GetWidth * CellSize
 
         If MapY < 0 Then PositionY = 0
-        If MapY > Map.GetHeight Then PositionY = Map.GetHeight * 32
+        If MapY > Map.GetHeight Then PositionY = Map.GetHeight * CellSize
 
         ' Angle 0 points up because screen Y grows downward; a larger angle turns clockwise.
         PositionX += Math.Sin(myAngle) * Speed

@@ -220,9 +220,9 @@ Partial Public Class frmMain
                 End If
 
                 Ship = New CShip(BaseShip)
-                Ship.PositionX = Map.GetWidth * 32 * Random.NextDouble()
+                Ship.PositionX = Map.GetWidth * CellSize * Random.NextDouble()
                 ' Aircraft stay out of the bottom 10% of the map, where the raptor is placed.
-                Ship.PositionY = Map.GetHeight * 32 * Random.NextDouble() * 0.9
+                Ship.PositionY = Map.GetHeight * CellSize * Random.NextDouble() * 0.9
                 Ship.Team = "Lithos"
                 Ship.AI = "hunt"
                 Ship.SetRandomAngle()
@@ -252,8 +252,8 @@ Partial Public Class frmMain
         Loop While True
 
         Dim RaptorPosY, RaptorPosX, intHighest, DistToClosest As Integer
-        RaptorPosX = Map.GetWidth * 32 * 0.5
-        RaptorPosY = Map.GetHeight * 32 * 0.95
+        RaptorPosX = Map.GetWidth * CellSize * 0.5
+        RaptorPosY = Map.GetHeight * CellSize * 0.95
         intHighest = Integer.MinValue
         ' Of 100 random spots in the bottom rows, keeps the one whose nearest live ship is
         ' farthest away (Manhattan distance in pixels). The raptor is added only afterwards, so it
@@ -261,9 +261,9 @@ Partial Public Class frmMain
         For i = 1 To 100
             DistToClosest = Integer.MaxValue
             myRaptor.PositionX = Random.Next(2, _
-                Map.GetWidth - 2) * 32
+                Map.GetWidth - 2) * CellSize
             myRaptor.PositionY = Random.Next(Map.GetHeight * 0.93, _
-                Map.GetHeight - 2) * 32
+                Map.GetHeight - 2) * CellSize
             For j = 0 To UBound(Ships)
                 If Not Ship_Dead(Ships(j)) Then
                     temp = Math.Abs(Ships(j).PositionX - myRaptor.PositionX) + _
@@ -320,8 +320,8 @@ Partial Public Class frmMain
         For temp1 = 1 To 5
             ' intLowestChallengeDiff is reused here to hold the distance to the nearest live ship.
             intLowestChallengeDiff = Integer.MaxValue
-            Boss.PositionX = Random.Next(2, Map.GetWidth - 2) * 32
-            Boss.PositionY = Random.Next(2, Map.GetHeight * 0.1) * 32
+            Boss.PositionX = Random.Next(2, Map.GetWidth - 2) * CellSize
+            Boss.PositionY = Random.Next(2, Map.GetHeight * 0.1) * CellSize
             For temp = 0 To UBound(Ships)
                 If Not Ship_Dead(Ships(temp)) Then
                     Dim tempDist As Integer = Math.Abs(Ships(temp).PositionX - Boss.PositionX) + _
@@ -456,8 +456,8 @@ Partial Public Class frmMain
         ' Only cells in the 21 by 21 block around the raptor are ticked; cells farther out stay
         ' frozen.
         Dim CoordsWanted As Integer = 10
-        X = Math.Floor(myRaptor.PositionX / 32)
-        Y = Math.Floor(myRaptor.PositionY / 32)
+        X = Math.Floor(myRaptor.PositionX / CellSize)
+        Y = Math.Floor(myRaptor.PositionY / CellSize)
         For I = X - CoordsWanted To X + CoordsWanted
             For J = Y - CoordsWanted To Y + CoordsWanted
                 If Map.InBounds(I, J) AndAlso Map.Cells(I, J).GetHP() > 0 Then Map.Cells(I, J).Tick()
@@ -536,8 +536,8 @@ Partial Public Class frmMain
             myDrawRelY = ClientSize.Height / 2 - myRaptor.PositionY
         End If
 
-        myDrawCCX = Math.Floor(myRaptor.PositionX / 32)
-        myDrawCCY = Math.Floor(myRaptor.PositionY / 32)
+        myDrawCCX = Math.Floor(myRaptor.PositionX / CellSize)
+        myDrawCCY = Math.Floor(myRaptor.PositionY / CellSize)
 
         ' The clamp keeps the starting cell within the map's range even when the raptor is past an
         ' edge.
@@ -553,7 +553,7 @@ Partial Public Class frmMain
         MinX = myDrawCCX
         While Map.InBounds(MinX - 1, myDrawCCY)
             MinX -= 1
-            If Map.Cells(MinX, myDrawCCY).DrawX(myDrawRelX) < -32 Then Exit While
+            If Map.Cells(MinX, myDrawCCY).DrawX(myDrawRelX) < -CellSize Then Exit While
         End While
         MaxX = myDrawCCX
         While Map.InBounds(MaxX + 1, myDrawCCY)
@@ -563,7 +563,7 @@ Partial Public Class frmMain
         MinY = myDrawCCY
         While Map.InBounds(myDrawCCX, MinY - 1)
             MinY -= 1
-            If Map.Cells(myDrawCCX, MinY).DrawY(myDrawRelY) < -32 Then Exit While
+            If Map.Cells(myDrawCCX, MinY).DrawY(myDrawRelY) < -CellSize Then Exit While
         End While
         MaxY = myDrawCCY
         While Map.InBounds(myDrawCCX, MaxY + 1)
@@ -585,22 +585,22 @@ Partial Public Class frmMain
                     If Map.InBounds(X, Y - 1) AndAlso _
                         Not Map.Cells(X, Y - 1).GetTile().Water _
                         Then G.DrawImageUnscaled(PickCoast(X, Y, Coast4), _
-                        X * 32 + myDrawRelX, Y * 32 + myDrawRelY)
+                        X * CellSize + myDrawRelX, Y * CellSize + myDrawRelY)
                     If Map.InBounds(X - 1, Y) AndAlso _
                         Not Map.Cells(X - 1, Y).GetTile().Water _
                         Then G.DrawImageUnscaled(PickCoast(X, Y, Coast2), _
-                        X * 32 + myDrawRelX, Y * 32 + myDrawRelY)
+                        X * CellSize + myDrawRelX, Y * CellSize + myDrawRelY)
                     If Map.InBounds(X, Y + 1) AndAlso _
                         Not Map.Cells(X, Y + 1).GetTile().Water Then
                         Dim tempBitmap As Bitmap = PickCoast(X, Y, Coast0)
                         G.DrawImageUnscaled(tempBitmap, _
-                        X * 32 + myDrawRelX, Y * 32 + myDrawRelY + 32 - tempBitmap.Height)
+                        X * CellSize + myDrawRelX, Y * CellSize + myDrawRelY + CellSize - tempBitmap.Height)
                     End If
                     If Map.InBounds(X + 1, Y) AndAlso _
                         Not Map.Cells(X + 1, Y).GetTile().Water Then
                         Dim tempBitmap As Bitmap = PickCoast(X, Y, Coast6)
                         G.DrawImageUnscaled(tempBitmap, _
-                        X * 32 + myDrawRelX + 32 - tempBitmap.Width, Y * 32 + myDrawRelY)
+                        X * CellSize + myDrawRelX + CellSize - tempBitmap.Width, Y * CellSize + myDrawRelY)
                     End If
                 End If
             Next Y
@@ -818,12 +818,12 @@ Partial Public Class frmMain
     '******************************************************************************
     Public Sub DrawTopShadow(ByRef G As Graphics, ByVal X As Integer, ByVal Y As Integer, ByVal RelX As Integer, ByVal RelY As Integer)
         Dim Left As Integer = Map.Cells(X, Y).DrawX(RelX), Top As Integer = Map.Cells(X, Y).DrawY(RelY)
-        G.FillPolygon(myBuildingShadowBrush, New Point() {New Point(Left, Top), New Point(Left + 32, Top), New Point(Left, Top + 32)})
+        G.FillPolygon(myBuildingShadowBrush, New Point() {New Point(Left, Top), New Point(Left + CellSize, Top), New Point(Left, Top + CellSize)})
     End Sub
 
     Public Sub DrawBottomShadow(ByRef G As Graphics, ByVal X As Integer, ByVal Y As Integer, ByVal RelX As Integer, ByVal RelY As Integer)
         Dim Left As Integer = Map.Cells(X, Y).DrawX(RelX), Top As Integer = Map.Cells(X, Y).DrawY(RelY)
-        G.FillPolygon(myBuildingShadowBrush, New Point() {New Point(Left + 32, Top), New Point(Left + 32, Top + 32), New Point(Left, Top + 32)})
+        G.FillPolygon(myBuildingShadowBrush, New Point() {New Point(Left + CellSize, Top), New Point(Left + CellSize, Top + CellSize), New Point(Left, Top + CellSize)})
     End Sub
 
     '******************************************************************************
@@ -863,8 +863,8 @@ Partial Public Class frmMain
         Dim tempX, tempY As Integer
         ' Radar scale is 2 pixels per 32-pixel cell, centred on the raptor; a ship 320 pixels to
         ' the right appears 20 pixels right of screen centre.
-        tempX = (X - myRaptor.PositionX) / 32 * 2 + ClientSize.Width / 2
-        tempY = (Y - myRaptor.PositionY) / 32 * 2 + ClientSize.Height / 2
+        tempX = (X - myRaptor.PositionX) / CellSize * 2 + ClientSize.Width / 2
+        tempY = (Y - myRaptor.PositionY) / CellSize * 2 + ClientSize.Height / 2
         Return New Point(tempX, tempY)
     End Function
 
@@ -903,7 +903,7 @@ Partial Public Class frmMain
     Public Sub DrawRadarMissionTarget(ByRef G As Graphics)
         Dim T As Point
         Dim Pen As Pen
-        T = RadarCoordinatesFor(myTargetCell.GetX() * 32, myTargetCell.GetY() * 32)
+        T = RadarCoordinatesFor(myTargetCell.GetX() * CellSize, myTargetCell.GetY() * CellSize)
         Pen = New Pen(Drawing.Color.FromArgb(myFrmOptions.trackRadarOpacity.Value, myDrawTargetPen.Color))
         G.DrawRectangle(Pen, T.X - 5, T.Y - 5, 10, 10)
         Pen.Dispose()
