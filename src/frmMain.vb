@@ -174,7 +174,7 @@ Partial Public Class frmMain
     '******************************************************************************
     Public Sub GenerateLevel()
         ' Map is 50 to 99 cells wide and 200 to 499 cells high.
-        Map.NewMap(Random.Next(0, GameTickInterval) + GameTickInterval, Random.Next(0, 3 * 100) + 2 * 100)
+        Map.NewMap(Random.Next(0, 50) + 50, Random.Next(0, 300) + 200)
         System.GC.Collect()
         Dim i, j As Integer
         ' Scatters random tiles over 5% of the cells, e.g. 75 by 300 cells gives 1125 calls.
@@ -204,7 +204,7 @@ Partial Public Class frmMain
         ' With MissionsFlown at 0 the divisor is infinite and the rating comes out as 0. Otherwise
         ' the raptor's rating is spread over the ships, e.g. rating 1000, 60 ships, 10 missions
         ' gives 1000 / 6, about 167.
-        ShipChallengeRating = myRaptor.GetChallengeRating() * 1 / (ShipsToGenerate / You.MissionsFlown)
+        ShipChallengeRating = myRaptor.GetChallengeRating() / (ShipsToGenerate / You.MissionsFlown)
 
         For i = 1 To ShipsToGenerate
             ' About 6 in 10 slots become aircraft; the rest become ground targets.
@@ -780,17 +780,17 @@ Partial Public Class frmMain
 
         ' Blinks: visible for 250 ms of every 500.
         If myBossApproaching > Environment.TickCount AndAlso _
-            (Environment.TickCount Mod 500) <= (500 / 2) _
+            (Environment.TickCount Mod 500) <= 250 _
             Then G.DrawString("Boss Approaching!", myDrawFont, Brushes.OrangeRed, _
             ClientSize.Width / 2 - G.MeasureString("Boss Approaching!", myDrawFont).Width / 2, _
-            3 * 4)
+            12)
 
-        If myGamePaused AndAlso (Environment.TickCount Mod 500) <= (500 / 2) _
+        If myGamePaused AndAlso (Environment.TickCount Mod 500) <= 250 _
             Then G.DrawString("Game Paused.  Hit [Pause] to continue.", _
             myDrawFont, Brushes.OrangeRed, _
             ClientSize.Width / 2 - _
             G.MeasureString("Game Paused.  Hit [Pause] to continue.", myDrawFont).Width / 2, _
-            3 * 2 * 4)
+            24)
 
         ' Controls are shown during the first mission and while paused.
         If You.MissionsFlown = 0 Or myGamePaused Then
