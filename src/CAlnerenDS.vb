@@ -87,18 +87,18 @@ Public Class CAlnerenDS
         ''' positions. No secondary buffer is copied; PlayNo3D loads one on demand.
         ''' </summary>
         Public Function Clone() As CSound
-            Dim Temp As New CSound(myAlnerenDS)
-            Temp.my3D = my3D
-            Temp.myPath = myPath
-            Temp.myFile = myFile
+            Dim Copy As New CSound(myAlnerenDS)
+            Copy.my3D = my3D
+            Copy.myPath = myPath
+            Copy.myFile = myFile
 
             If my3D Then
-                Temp.myBuffer = myBuffer.Clone(myAlnerenDS.GetDevice)
-                Temp.my3DBuffer = New Buffer3D(Temp.myBuffer)
-                Temp.SetPosition(my3DBuffer.Position)
+                Copy.myBuffer = myBuffer.Clone(myAlnerenDS.GetDevice)
+                Copy.my3DBuffer = New Buffer3D(Copy.myBuffer)
+                Copy.SetPosition(my3DBuffer.Position)
             End If
 
-            Return Temp
+            Return Copy
         End Function
 
         Public Sub CloneSound(ByRef Another As CSound)
@@ -200,17 +200,17 @@ Public Class CAlnerenDS
         ''' True only when no buffer is playing; a missing buffer counts as stopped.
         ''' </summary>
         Public Function Stopped() As Boolean
-            Dim WasStopped As Boolean = True
+            Dim SecondaryStopped As Boolean = True
             Stopped = True
 
             If my3D Then
                 Stopped = Not myBuffer.Status.Playing
             End If
             If mySecondaryBuffer IsNot Nothing Then
-                WasStopped = Not mySecondaryBuffer.Status.Playing
+                SecondaryStopped = Not mySecondaryBuffer.Status.Playing
             End If
 
-            Return Stopped And WasStopped
+            Return Stopped And SecondaryStopped
         End Function
     End Class
 

@@ -43,8 +43,8 @@ Public Class CProjectile
     Sub Tick()
 
         Dim I As Integer
-        Dim _SpeedX As Integer, SpeedX As Single
-        Dim Num As Single
+        Dim Steps As Integer, StepLength As Single
+        Dim AngleDifference As Single
 
         ' A ray that has ended stays on screen for one extra tick before moving or dying.
         If myRayDrawing > 0 Then
@@ -56,12 +56,12 @@ Public Class CProjectile
         If myBaseWeapon.WeaponType = WeaponTypes.Missile Then
             If mdlMain.Target_Dead(myTarget) = False Then
                 ' Rotate it towards the target
-                Num = mdlMain.GetAngleDifference(myAngle, mdlMain.GetAngleTo(myX, myY, myTarget.GetX, myTarget.GetY))
+                AngleDifference = mdlMain.GetAngleDifference(myAngle, mdlMain.GetAngleTo(myX, myY, myTarget.GetX, myTarget.GetY))
                 ' The missile turns by the full TurnSpeed each tick, whatever the remaining
                 ' difference is.
-                If Num < 0 Then
+                If AngleDifference < 0 Then
                     myAngle -= myBaseWeapon.TurnSpeed
-                ElseIf Num > 0 Then
+                ElseIf AngleDifference > 0 Then
                     myAngle += myBaseWeapon.TurnSpeed
                 End If
                 ' This keeps the angle within 0 to 2*PI after the turn.
@@ -77,14 +77,14 @@ Public Class CProjectile
         ' Moving in sub-steps keeps fast shots from skipping past thin targets. There is one step
         ' per roughly 21 units of speed, at least one, rounded to an integer. For example, speed
         ' 64 gives 3 steps of 21.33 and speed 40 gives 2 steps of 20.
-        _SpeedX = Math.Max(mySpeed / CellSize * 1.5, 1)
-        SpeedX = mySpeed / _SpeedX
-        For I = 1 To _SpeedX
+        Steps = Math.Max(mySpeed / CellSize * 1.5, 1)
+        StepLength = mySpeed / Steps
+        For I = 1 To Steps
             ' Move towards its direction
-            myX += System.Math.Sin(myAngle) * SpeedX
+            myX += System.Math.Sin(myAngle) * StepLength
             ' Angle 0 points up the screen, because Y grows downward, and the angle increases
             ' clockwise.
-            myY -= System.Math.Cos(myAngle) * SpeedX
+            myY -= System.Math.Cos(myAngle) * StepLength
 
             ' Detect if hitting the ship, or ground
             If Not myAimingDown Then
@@ -249,10 +249,10 @@ Public Class CProjectile
 
     Sub Draw(ByVal G As System.Drawing.Graphics, ByVal RelativeX As Integer, ByVal RelativeY As Integer)
 
-        Dim MX As Integer, MY As Integer
-        Dim T As Integer, SinX As Single
+        Dim TailX As Integer, TailY As Integer
+        Dim T As Integer, Brightness As Single
         Dim Percent As Single
-        Dim RC As Color
+        Dim RayColor As Color
         Dim ActualSize As Single
 
         Select Case myBaseWeapon.WeaponType
@@ -265,30 +265,30 @@ Public Class CProjectile
             Case WeaponTypes.Missile, WeaponTypes.Rocket
                 ' The tail end is drawn Size pixels behind the nose, against the direction of
                 ' travel.
-                MX = DrawX(RelativeX) - (myBaseWeapon.Size * Math.Sin(myAngle))
-                MY = DrawY(RelativeY) + (myBaseWeapon.Size * Math.Cos(myAngle))
+                TailX = DrawX(RelativeX) - (myBaseWeapon.Size * Math.Sin(myAngle))
+                TailY = DrawY(RelativeY) + (myBaseWeapon.Size * Math.Cos(myAngle))
                 G.FillEllipse(Brushes.BlueViolet, _
-                    CSng(MX - myBaseWeapon.Size / 4), CSng(MY - myBaseWeapon.Size / 4), _
+                    CSng(TailX - myBaseWeapon.Size / 4), CSng(TailY - myBaseWeapon.Size / 4), _
                     CSng(myBaseWeapon.Size / 2), CSng(myBaseWeapon.Size / 2))
                 G.DrawLine( _
                     New Pen(myBaseWeapon.Color, myBaseWeapon.Size * 0.33), _
-                    DrawX(RelativeX), DrawY(RelativeY), MX, MY)
+                    DrawX(RelativeX), DrawY(RelativeY), TailX, TailY)
             Case WeaponTypes.Ray
                 ' Layers are drawn from the widest to the thinnest. Brightness is the square root
                 ' of (1.25 - Percent), capped at 1, so the outer layer is at 0.5 and layers at
                 ' Percent 0.25 or below are at full brightness.
                 For T = myBaseWeapon.Size To 1 Step -1
                     Percent = (T / myBaseWeapon.Size)
-                    SinX = (1 - Percent + 0.25) ^ 0.5
-                    If SinX > 1 Then SinX = 1
-                    RC = Color.FromArgb(myBaseWeapon.Color.R * SinX, myBaseWeapon.Color.G * SinX, myBaseWeapon.Color.B * SinX)
+                    Brightness = (1 - Percent + 0.25) ^ 0.5
+                    If Brightness > 1 Then Brightness = 1
+                    RayColor = Color.FromArgb(myBaseWeapon.Color.R * Brightness, myBaseWeapon.Color.G * Brightness, myBaseWeapon.Color.B * Brightness)
                     ' The muzzle glow at the start point is at most 17 pixels across.
                     ActualSize = 17 * Percent
-                    G.FillEllipse(New SolidBrush(RC), myStartX + RelativeX - (ActualSize / 2), myStartY + RelativeY - (ActualSize / 2), ActualSize, ActualSize)
+                    G.FillEllipse(New SolidBrush(RayColor), myStartX + RelativeX - (ActualSize / 2), myStartY + RelativeY - (ActualSize / 2), ActualSize, ActualSize)
                     If myHit = True Then
-                        G.DrawLine(New Pen(RC, T), myStartX + RelativeX, myStartY + RelativeY, myHitX + RelativeX, myHitY + RelativeY)
+                        G.DrawLine(New Pen(RayColor, T), myStartX + RelativeX, myStartY + RelativeY, myHitX + RelativeX, myHitY + RelativeY)
                     Else
-                        G.DrawLine(New Pen(RC, T), myStartX + RelativeX, myStartY + RelativeY, DrawX(RelativeX), DrawY(RelativeY))
+                        G.DrawLine(New Pen(RayColor, T), myStartX + RelativeX, myStartY + RelativeY, DrawX(RelativeX), DrawY(RelativeY))
                     End If
                 Next T
             Case WeaponTypes.Plasma

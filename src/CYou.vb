@@ -355,14 +355,14 @@ Public Class CYou
         Dim i As Integer
         For i = 0 To NotEquippedItems.Count - 1
             If NotEquippedItems.Item(i).Name = ItemName Then
-                Dim OldEquippedWeapon As CBaseWeapon
+                Dim NewWeapon As CBaseWeapon
 
-                OldEquippedWeapon = NotEquippedItems.Item(i)
+                NewWeapon = NotEquippedItems.Item(i)
                 NotEquippedItems.RemoveAt(i)
 
                 Unequip(Slot)
 
-                myWeaponSlots(Slot).BaseWeapon = OldEquippedWeapon
+                myWeaponSlots(Slot).BaseWeapon = NewWeapon
                 Exit For
             End If
         Next i

@@ -238,15 +238,15 @@ Module MdlAllPurpose
 
     'Hashes a string using an average hashing function, then returns the result.
     Function HashString(ByVal Str As String) As Long
-        Dim Text As Long, Temp2 As Long
+        Dim Position As Long, Hash As Long
 
-        For Text = 1 To Str.Length
+        For Position = 1 To Str.Length
             ' Each character code is weighted by its 1-based position, so "ab" gives 1*97 + 2*98 =
             ' 293. An empty string gives 0, and different strings can share a value.
-            Temp2 = Temp2 + (Text * Asc(Mid$(Str, Text, 1)))
-        Next Text
+            Hash = Hash + (Position * Asc(Mid$(Str, Position, 1)))
+        Next Position
 
-        Return Temp2
+        Return Hash
     End Function
 
     'Brightens a color, to create for instance two shades of the same color. The
@@ -888,7 +888,7 @@ Module MdlAllPurpose
 
         'Sets the text of the tooltip.
         Public Sub SetText(ByRef Text As String)
-            Dim Height As Integer, Width As Integer, HeightMultipler As Integer, Look2 As Integer = -1
+            Dim Height As Integer, Width As Integer, HeightMultiplier As Integer, LineFeedAt As Integer = -1
 
             '------ Set the text.
             myLabel.Text = Text
@@ -896,10 +896,10 @@ Module MdlAllPurpose
             '------ What is the current height multiplier?
             Do
                 '------ Count another line, increment the heigth multilpier.
-                HeightMultipler += 1
+                HeightMultiplier += 1
                 ' This counts line-feed-separated lines, so "a" + Lf + "b" gives 2.
-                Look2 = myLabel.Text.IndexOf(ControlChars.Lf, Look2 + 1)
-            Loop While Look2 >= 0
+                LineFeedAt = myLabel.Text.IndexOf(ControlChars.Lf, LineFeedAt + 1)
+            Loop While LineFeedAt >= 0
 
             '------ Set the auto-size mode to true.
             myLabel.AutoSize = True
@@ -914,7 +914,7 @@ Module MdlAllPurpose
             myLabel.AutoSize = False
 
             '------ Resize the text.
-            Height *= HeightMultipler
+            Height *= HeightMultiplier
             myLabel.Width = Width
             myLabel.Height = Height
 

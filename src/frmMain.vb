@@ -13,7 +13,7 @@ Partial Public Class frmMain
 
     Public Declare Function PeekMessage Lib "User32" Alias "PeekMessageW" (ByRef MSG As String, ByVal hWnd As Long, ByVal wMsgFilterMin As Integer, ByVal wMsgFilterMax As Integer, ByVal wRemoveMsg As Integer) As Boolean
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Double buffering matters because the loop invalidates the form on every tick.
         Me.SetStyle(ControlStyles.UserPaint, True)
         Me.SetStyle(ControlStyles.AllPaintingInWmPaint, True)
@@ -122,7 +122,7 @@ Partial Public Class frmMain
     '******************************************************************************
     'Procedure:  Function LoadCoast(ByVal Dire As Byte) As Bitmap()
     'Purpose:  To load coasts from bitmap
-    'Called by:  Form1_Load
+    'Called by:  frmMain_Load
     'Calls:  None
     'Input:  ByVal Dire As Byte
     'Output:  Array of coast bitmaps
@@ -234,7 +234,7 @@ Partial Public Class frmMain
 
         SpawnBoss()
 
-        Dim temp As Integer
+        Dim Distance As Integer
         Dim X, Y As Integer
 
         Do
@@ -266,9 +266,9 @@ Partial Public Class frmMain
                 Map.GetHeight - 2) * CellSize
             For j = 0 To UBound(Ships)
                 If Not Ship_Dead(Ships(j)) Then
-                    temp = Math.Abs(Ships(j).PositionX - myRaptor.PositionX) + _
+                    Distance = Math.Abs(Ships(j).PositionX - myRaptor.PositionX) + _
                         Math.Abs(Ships(j).PositionY - myRaptor.PositionY)
-                    If temp < DistToClosest Then DistToClosest = temp
+                    If Distance < DistToClosest Then DistToClosest = Distance
                 End If
             Next j
             If DistToClosest > intHighest Then
@@ -297,44 +297,42 @@ Partial Public Class frmMain
         ' e.g. 50 missions gives 1.5, so the chosen boss is the one whose rating is nearest to 1.5
         ' times the raptor's. Ties keep the earlier entry.
         Dim BossChallengeRating As Single = 1 + You.MissionsFlown / 100
-        Dim BaseBoss, BestBaseBoss As CBaseShip
+        Dim BestBaseBoss As CBaseShip
         BestBaseBoss = Nothing
         Dim intLowestChallengeDiff As Integer = Integer.MaxValue
-        Dim temp1 As Integer
-        Dim temp As Integer
-        For temp1 = 0 To UBound(BaseBosses)
-            temp = Math.Abs(myRaptor.GetChallengeRating * BossChallengeRating - _
-                BaseBosses(temp1).GetChallengeRating)
-            If temp < intLowestChallengeDiff Then
-                intLowestChallengeDiff = temp
-                BestBaseBoss = BaseBosses(temp1)
+        Dim I, J As Integer
+        Dim ChallengeDiff, DistToClosest As Integer
+        For I = 0 To UBound(BaseBosses)
+            ChallengeDiff = Math.Abs(myRaptor.GetChallengeRating * BossChallengeRating - _
+                BaseBosses(I).GetChallengeRating)
+            If ChallengeDiff < intLowestChallengeDiff Then
+                intLowestChallengeDiff = ChallengeDiff
+                BestBaseBoss = BaseBosses(I)
             End If
-        Next temp1
-        BaseBoss = BestBaseBoss
+        Next I
         Dim Boss As CShip
-        Boss = New CShip(BaseBoss)
+        Boss = New CShip(BestBaseBoss)
         intHighest = Integer.MinValue
         Boss.Team = "Lithos"
         Boss.AI = "hunt"
         ' Five random spots in the top 10% of rows; the one farthest from its nearest ship wins.
-        For temp1 = 1 To 5
-            ' intLowestChallengeDiff is reused here to hold the distance to the nearest live ship.
-            intLowestChallengeDiff = Integer.MaxValue
+        For I = 1 To 5
+            DistToClosest = Integer.MaxValue
             Boss.PositionX = Random.Next(2, Map.GetWidth - 2) * CellSize
             Boss.PositionY = Random.Next(2, Map.GetHeight * 0.1) * CellSize
-            For temp = 0 To UBound(Ships)
-                If Not Ship_Dead(Ships(temp)) Then
-                    Dim tempDist As Integer = Math.Abs(Ships(temp).PositionX - Boss.PositionX) + _
-                        Math.Abs(Ships(temp).PositionY - Boss.PositionY)
-                    If tempDist < intLowestChallengeDiff Then intLowestChallengeDiff = tempDist
+            For J = 0 To UBound(Ships)
+                If Not Ship_Dead(Ships(J)) Then
+                    Dim Distance As Integer = Math.Abs(Ships(J).PositionX - Boss.PositionX) + _
+                        Math.Abs(Ships(J).PositionY - Boss.PositionY)
+                    If Distance < DistToClosest Then DistToClosest = Distance
                 End If
-            Next temp
-            If intLowestChallengeDiff > intHighest Then
-                intHighest = intLowestChallengeDiff
+            Next J
+            If DistToClosest > intHighest Then
+                intHighest = DistToClosest
                 X = Boss.PositionX
                 Y = Boss.PositionY
             End If
-        Next temp1
+        Next I
         Boss.PositionX = X : Boss.PositionY = Y
         Boss.SetRandomAngle()
         AddShip(Boss)
@@ -482,7 +480,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub Form1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
+    Private Sub frmMain_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         Draw(e.Graphics)
     End Sub
 
@@ -499,14 +497,14 @@ Partial Public Class frmMain
     '******************************************************************************
     'Procedure:  Sub Draw()
     'Purpose:  To draw everything onscreen
-    'Called by:  Form1_Paint
+    'Called by:  frmMain_Paint
     'Calls:  ???
     'Input:  ByRef G As Graphics
     'Output:  None
     'Remarks:  None
     '******************************************************************************
     Public Overloads Sub Draw(ByRef G As Graphics)
-        Dim i As Integer = Environment.TickCount
+        Dim DrawStart As Integer = Environment.TickCount
         Dim X, Y As Single
         Dim j As Integer
 
@@ -721,7 +719,7 @@ Partial Public Class frmMain
         DrawRadarMissionTarget(G)
 
         myRaptor.FireFrom(0, X, Y)
-        Dim MddArea As Single = myFrmOptions.trackAimingAidLength.Value / 100
+        Dim AimingAidLength As Single = myFrmOptions.trackAimingAidLength.Value / 100
 
         Dim AimingAidColor As Color = Color.FromArgb( _
             myFrmOptions.trackAimingAidOpacity.Value, Color.Orange)
@@ -735,8 +733,8 @@ Partial Public Class frmMain
         Dim AimingAidBrush As New SolidBrush(AimingAidColor)
         For j = 1 To 5
             G.FillEllipse(AimingAidBrush, _
-                CSng(((j / 5) * ClientSize.Height * MddArea) * myRaptorSin + X + myDrawRelX - 2), _
-                CSng(-((j / 5) * ClientSize.Height * MddArea) * myRaptorCos + Y + myDrawRelY), _
+                CSng(((j / 5) * ClientSize.Height * AimingAidLength) * myRaptorSin + X + myDrawRelX - 2), _
+                CSng(-((j / 5) * ClientSize.Height * AimingAidLength) * myRaptorCos + Y + myDrawRelY), _
                 4, 4)
         Next j
         AimingAidBrush.Dispose()
@@ -806,7 +804,7 @@ Partial Public Class frmMain
         myTimes(9) = Environment.TickCount - myTimes(9)
 
         myFrameCount += 1
-        myDrawTime = Environment.TickCount - i
+        myDrawTime = Environment.TickCount - DrawStart
 
     End Sub
 
@@ -912,7 +910,7 @@ Partial Public Class frmMain
     '******************************************************************************
     'Procedure:  Sub QuitMissionEarly()
     'Purpose:  To quit the mission on the user's request
-    'Called by:  Form1_KeyUp
+    'Called by:  frmMain_KeyUp
     '           frmMain_Closing
     'Calls:  ???
     'Input:  None
@@ -934,7 +932,7 @@ Partial Public Class frmMain
 
 #End Region
 
-    Private Sub Form1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
+    Private Sub frmMain_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Select Case e.KeyCode
             Case Keys.Up, Keys.NumPad8 : myUpDown = True
             Case Keys.Down, Keys.NumPad2 : myDownDown = True
@@ -946,7 +944,7 @@ Partial Public Class frmMain
         End Select
     End Sub
 
-    Private Sub Form1_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
+    Private Sub frmMain_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyUp
         Select Case e.KeyCode
             Case Keys.Up, Keys.NumPad8 : myUpDown = False
             Case Keys.Down, Keys.NumPad2 : myDownDown = False

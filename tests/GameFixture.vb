@@ -11,7 +11,7 @@ Public Class GameFixture
         IO.File.WriteAllText(App_Path() & "Data/Cache/Stale.bmp", "")
         IO.File.WriteAllText("RemoveCache.txt", "")
         mdlMain.Load()
-        Handler(myFrmMain, "Form1_Load")
+        Handler(myFrmMain, "frmMain_Load")
     End Sub
 End Class
 

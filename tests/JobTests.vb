@@ -251,11 +251,11 @@ Public Class JobTests
         Dim Numpad() As Keys = {Keys.NumPad8, Keys.NumPad2, Keys.NumPad4, Keys.NumPad6}
         Dim Steering = Function() {"myUpDown", "myDownDown", "myLeftDown", "myRightDown"}.Select(Function(F) CBool(Field(myFrmMain, F)))
         For Each Key As Keys In Numpad
-            Handler(myFrmMain, "Form1_KeyDown", New KeyEventArgs(Key))
+            Handler(myFrmMain, "frmMain_KeyDown", New KeyEventArgs(Key))
         Next
         Assert.Equal({True, True, True, True}, Steering())
         For Each Key As Keys In Numpad
-            Handler(myFrmMain, "Form1_KeyUp", New KeyEventArgs(Key))
+            Handler(myFrmMain, "frmMain_KeyUp", New KeyEventArgs(Key))
         Next
         Assert.Equal({False, False, False, False}, Steering())
     End Sub
