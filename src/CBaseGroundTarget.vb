@@ -30,7 +30,7 @@ Public Class CBaseGroundTarget
     Public Function GetChallengeRating() As Integer
         'calculate rating
         Dim Rating As Integer
-        Rating = CInt(ToDegrees(TurnSpeed) + (Armor + 0) * 3)
+        Rating = CInt(ToDegrees(TurnSpeed) + Armor * 3)
         Return Rating
     End Function
 End Class

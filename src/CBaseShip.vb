@@ -28,7 +28,7 @@ Public Class CBaseShip
         Dim Rating As Integer
         ' Three points per armor unit plus both speeds: MinSpeed 2, MaxSpeed 8 and Armor 10 give
         ' 40 before the turn term.
-        Rating = CInt(MinSpeed + MaxSpeed + ToDegrees(TurnSpeed) + (Armor + 0) * 3)
+        Rating = CInt(MinSpeed + MaxSpeed + ToDegrees(TurnSpeed) + Armor * 3)
 
         'add weapon ratings
         For I = 0 To WeaponSlots.Count - 1

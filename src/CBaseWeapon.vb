@@ -20,7 +20,7 @@ Public Class CBaseWeapon
         Dim Rating As Integer
         ' Delay is in milliseconds but counts as at least one second: Damage 10 with Delay 500
         ' scores 10000, tripled if auto-tracking.
-        Rating = Damage / Math.Max((Delay / 1000), 1) * 1000 * IIf(AutoTracking = True, 3, 1) + (Speed / Range) + (100 * (1 - Inaccuracy / 6.283185307179586))
+        Rating = Damage / Math.Max((Delay / 1000), 1) * 1000 * IIf(AutoTracking = True, 3, 1) + (Speed / Range) + (100 * (1 - Inaccuracy / (2 * Math.PI)))
         Return Rating
     End Function
 

@@ -39,7 +39,7 @@ Public Class CGroundTarget
     End Sub
 
     Public Sub Draw(ByRef G As Graphics, ByVal RelativeX As Integer, ByVal RelativeY As Integer)
-        If myBaseGroundTarget.TurretPictures Is Nothing = True Then Exit Sub
+        If myBaseGroundTarget.TurretPictures Is Nothing Then Exit Sub
         Dim X As Integer
         Dim Y As Integer
         Dim Pict As CStaticBitmap = Nothing
@@ -52,12 +52,12 @@ Public Class CGroundTarget
 
     Public Sub TurnLeft()
         myAngle -= myBaseGroundTarget.TurnSpeed
-        If myAngle < 0 Then myAngle += 6.283185307179586
+        If myAngle < 0 Then myAngle += 2 * Math.PI
     End Sub
 
     Public Sub TurnRight()
         myAngle += myBaseGroundTarget.TurnSpeed
-        If myAngle >= 6.283185307179586 Then myAngle -= 6.283185307179586
+        If myAngle >= 2 * Math.PI Then myAngle -= 2 * Math.PI
     End Sub
 
     Public Sub Fire()
@@ -66,7 +66,7 @@ Public Class CGroundTarget
             ' waits a full delay to retry.
             myNextShot = CInt(GameTime + myBaseGroundTarget.BaseWeapon.Delay)
 
-            If myTarget Is Nothing = True Then
+            If myTarget Is Nothing Then
                 If myBaseGroundTarget.BaseWeapon.WeaponType = WeaponTypes.Missile Then
                     'target HAS TO be chosen before launching a missile
                     Exit Sub

@@ -1,5 +1,3 @@
-Imports Microsoft.DirectX
-
 ''' <summary>
 ''' Byte-backed; members number 0 to 5 in declaration order.
 ''' </summary>

@@ -599,8 +599,6 @@ Module mdlMain
         Return False 'Explosion wasn't added.
     End Function
     Public Function Explode_Fire(ByVal X As Integer, ByVal Y As Integer) As Boolean
-        Dim k As Integer = 1
-
         ' Random.Next is never negative, so Mod 3 + 1 picks index 1 to 3: Explosion1 to
         ' Explosion3. It never picks Spark1 (0) or RayHit1 (4).
         Return Explode(BaseExplosions(Random.Next Mod 3 + 1), X, Y)
@@ -644,8 +642,7 @@ Module mdlMain
     ''' for example both in [0, 2pi).
     ''' </summary>
     Public Function GetAngleDifference(ByVal FromAngle As Single, ByVal ToAngle As Single) As Single
-        Dim NewFromAngle As Single = FromAngle
-        Dim ReturnValue As Single = ToAngle - NewFromAngle
+        Dim ReturnValue As Single = ToAngle - FromAngle
         Dim AngleA As Single
 
         AngleA = CSng(ToAngle - (FromAngle + 2 * Math.PI))
@@ -653,14 +650,12 @@ Module mdlMain
         ' kept.
         If Math.Abs(AngleA) < Math.Abs(ReturnValue) Then
             'A is smaller than the return value
-            NewFromAngle = CSng(FromAngle + 2 * Math.PI)
             ReturnValue = AngleA
         End If
 
         AngleA = CSng(ToAngle - (FromAngle - 2 * Math.PI))
         If Math.Abs(AngleA) < Math.Abs(ReturnValue) Then
             'A is smaller than the return value
-            NewFromAngle = CSng(FromAngle - 2 * Math.PI)
             ReturnValue = AngleA
         End If
 
