@@ -37,8 +37,8 @@ Public Class CShip
     Class CWeaponSlot
 
         ''' <summary>
-        ''' Pictures are kept every 8 degrees, so the array has entries 0 to 45; entry 45 is a full
-        ''' 360-degree turn.
+        ''' Where the slot fires from across the ship, from -1 to +1 in half picture widths; positive
+        ''' is to the right of the heading.
         ''' </summary>
         Public Offset As Single
         Public BaseWeapon As CBaseWeapon
