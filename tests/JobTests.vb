@@ -206,7 +206,7 @@ Public Class JobTests
         Assert.Same(Map.Tiles(26), Target.GetTile)
         Assert.True(Target.GetHP >= 100)
         Assert.Contains(You.Raptor, Live)
-        Assert.True(You.Raptor.PositionY >= Math.Floor(Map.GetHeight * 0.93) * 32)
+        Assert.True(You.Raptor.PositionY >= Math.Floor(Map.GetHeight * 0.93) * CellSize)
 
         ' Each call places one ground target, whatever empty tile slots it draws first.
         Map.NewMap(60, 220)
@@ -265,7 +265,7 @@ Public Class JobTests
         NewPilot()
         Map.NewMap(60, 220)
         Dim Raptor As CShip = You.Raptor, Near As New CShip(BaseShips(0)), Far As New CShip(BaseShips(0))
-        Raptor.PositionX = 30 * 32 + 16 : Raptor.PositionY = 100 * 32 + 16 : Raptor.MegaBombs = 1
+        Raptor.PositionX = 30 * CellSize + 16 : Raptor.PositionY = 100 * CellSize + 16 : Raptor.MegaBombs = 1
         Near.PositionX = Raptor.PositionX + 100 : Near.PositionY = Raptor.PositionY
         Far.PositionX = Raptor.PositionX + 500 : Far.PositionY = Raptor.PositionY
         ReDim Ships(1)
@@ -369,17 +369,17 @@ Public Class JobTests
         myFrmMain.GenerateLevel()
         ReDim Ships(0)
         Ships(0) = You.Raptor
-        You.Raptor.PositionX = 25 * 32
+        You.Raptor.PositionX = 25 * CellSize
         myFrmOptions.optCenter.Checked = True
         myFrmOptions.chkHighQuality.Checked = True
-        Dim X As Integer = Math.Floor(You.Raptor.PositionX / 32) + 5, Y As Integer = Math.Floor(You.Raptor.PositionY / 32) - 5
+        Dim X As Integer = Math.Floor(You.Raptor.PositionX / CellSize) + 5, Y As Integer = Math.Floor(You.Raptor.PositionY / CellSize) - 5
         Map.Cells(X, Y).SetTile(0)
         Map.Cells(X, Y - 1).SetTile(9) : Map.Cells(X + 1, Y).SetTile(9) : Map.Cells(X + 1, Y - 1).SetTile(9)
         myFrmMain.GetType().GetField("myBuildingShadowBrush", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(myFrmMain, New SolidBrush(Color.FromArgb(100, 0, 0, 0)))
 
         Dim Screen As New Bitmap(myFrmMain.ClientSize.Width, myFrmMain.ClientSize.Height)
         myFrmMain.Draw(Graphics.FromImage(Screen))
-        Dim Left As Integer = X * 32 + Field(myFrmMain, "myDrawRelX"), Top As Integer = Y * 32 + Field(myFrmMain, "myDrawRelY")
+        Dim Left As Integer = Map.Cells(X, Y).DrawX(Field(myFrmMain, "myDrawRelX")), Top As Integer = Map.Cells(X, Y).DrawY(Field(myFrmMain, "myDrawRelY"))
         Dim Dirt As Color = Map.Tiles(0).Bitmap.GetPixel(16, 16), Shaded As Integer = Dirt.R * 155 \ 255
         Assert.InRange(CInt(Screen.GetPixel(Left + 4, Top + 4).R), Shaded - 1, Shaded + 1)
         Assert.InRange(CInt(Screen.GetPixel(Left + 28, Top + 28).R), Shaded - 1, Shaded + 1)
